@@ -232,6 +232,7 @@ Public Class frmFrontend
             NewAnchors.Add(Anchors(0))
             Anchors.RemoveAt(0)
         Else
+            If Anchors.Count > 0 Then Anchors.RemoveAt(0)
             NewAnchor = Nothing
             NewAnchor.dBV = TopDb.ToString()
             NewAnchors.Add(Nothing)

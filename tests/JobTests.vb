@@ -12,4 +12,19 @@ Public Class JobTests
             Assert.False(CType(Member(Form, "btnExport"), Button).Enabled)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub NewLayoutKeepsEachColourOnItsAnchor()
+        Using Form = Shown()
+            ClickAnchor(Form, 4, Color.Lime)
+            ClickAnchor(Form, 9, Color.Red)
+            CType(Member(Form, "nudZoom"), NumericUpDown).Value = 3
+            Dim All = Anchors(Form)
+            Assert.Equal("-24", Part(All(4), "dBV"))
+            Assert.Equal(Color.FromArgb(0, 252, 0), Part(All(4), "Color"))
+            Assert.False(Part(All(3), "ColorSet"))
+            Assert.False(Part(All(5), "ColorSet"))
+            Assert.True(Part(All(9), "ColorSet"))
+        End Using
+    End Sub
 End Class
