@@ -272,6 +272,7 @@ Public Class frmFrontend
             NewAnchors.Add(NewAnchor)
         End If
         Anchors = NewAnchors
+        If cbShowScale.Checked Then RethinkScaleLayout()
         RethinkBarColors()
     End Sub
 

@@ -27,4 +27,27 @@ Public Class JobTests
             Assert.True(Part(All(9), "ColorSet"))
         End Using
     End Sub
+
+    <Fact>
+    Public Sub NewHeightRebuildsTheScaleTicks()
+        Using Form = Shown()
+            ClickAnchor(Form, 0, Color.Blue)
+            ClickAnchor(Form, 9, Color.Red)
+            CType(Member(Form, "cbShowScale"), CheckBox).Checked = True
+            Run(Form, "cbShowScale_Click", Nothing, EventArgs.Empty)
+            Type(Form, "tbHeight", "100")
+            Dim Ticks As List(Of Integer) = Member(Form, "Scales")
+            Assert.Equal(8, Ticks.Count)
+            For Each Row In Ticks
+                Dim dB = -46 + Row * 48 / 99
+                Assert.InRange(Row, 1, 98)
+                Assert.InRange(dB - Math.Round(dB / 6) * 6, -0.5, 0.5)
+            Next
+            Dim Panel As Panel = Member(Form, "pnlPreview")
+            Using Canvas As New Bitmap(Panel.Width, Panel.Height), G = Graphics.FromImage(Canvas)
+                Run(Form, "pnlPreview_Paint", Panel, New PaintEventArgs(G, Panel.ClientRectangle))
+            End Using
+            Assert.EndsWith("};" & vbCrLf, Export(Form))
+        End Using
+    End Sub
 End Class
