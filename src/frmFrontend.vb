@@ -124,8 +124,9 @@ Public Class frmFrontend
         Dim RangeStartIndex, RangeEndIndex As Integer
         Dim RangeColor As Color
 
-        ' Cleared first so that the early exits leave no bar drawn.
+        ' Cleared first so that the early exits leave no bar drawn and no export.
         Colors = Nothing
+        btnExport.Enabled = False
         RangeStartIndex = 0
         Do While RangeStartIndex < Anchors.Count AndAlso Not Anchors(RangeStartIndex).ColorSet
             RangeStartIndex += 1

@@ -50,4 +50,24 @@ Public Class JobTests
             Assert.EndsWith("};" & vbCrLf, Export(Form))
         End Using
     End Sub
+
+    <Fact>
+    Public Sub AnchorColoursFillTheBarAndGateTheExport()
+        Using Form = Shown()
+            Dim Export As Button = Member(Form, "btnExport")
+            ClickAnchor(Form, 9, Color.FromArgb(255, 130, 7))
+            Assert.Equal(Color.FromArgb(248, 128, 0), Part(Anchors(Form)(9), "Color"))
+            Assert.Null(Member(Form, "Colors"))
+            ClickAnchor(Form, 0, Color.Blue)
+            Dim Colors As Color() = Member(Form, "Colors")
+            Assert.Equal(Color.FromArgb(0, 0, 248), Colors(0))
+            Assert.InRange(Colors(117).R, 1, 247)
+            Assert.InRange(Colors(117).B, 1, 247)
+            Assert.True(Export.Enabled)
+            ClickAnchor(Form, 0)
+            Assert.False(Part(Anchors(Form)(0), "ColorSet"))
+            Assert.Null(Member(Form, "Colors"))
+            Assert.False(Export.Enabled)
+        End Using
+    End Sub
 End Class
