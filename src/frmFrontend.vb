@@ -278,11 +278,18 @@ Public Class frmFrontend
     End Sub
 
     Private Function IntFromTb(TB As TextBox, ByRef Value As Integer) As Boolean
-        Return Integer.TryParse(TB.Text, Value)
+        ' TryParse writes 0 when it fails, so Value is changed only when the text is a number.
+        Dim Parsed As Integer
+        If Not Integer.TryParse(TB.Text, Parsed) Then Return False
+        Value = Parsed
+        Return True
     End Function
 
     Private Function DblFromTb(TB As TextBox, ByRef Value As Double) As Boolean
-        Return Double.TryParse(TB.Text, Value)
+        Dim Parsed As Double
+        If Not Double.TryParse(TB.Text, Parsed) Then Return False
+        Value = Parsed
+        Return True
     End Function
 
     Private Function IntFromTbFeedback(TB As TextBox, ByRef Value As Integer) As Boolean
@@ -448,6 +455,7 @@ Public Class frmFrontend
         If IntResultOnEnterKey(sender, e.KeyChar, TopDb) Then
             e.Handled = True
             RethinkBarLayout()
+            pnlPreview.Refresh()
         End If
     End Sub
 
@@ -461,6 +469,7 @@ Public Class frmFrontend
         If IntResultOnEnterKey(sender, e.KeyChar, BottomDb) Then
             e.Handled = True
             RethinkBarLayout()
+            pnlPreview.Refresh()
         End If
     End Sub
 
@@ -474,6 +483,7 @@ Public Class frmFrontend
         If IntResultOnEnterKey(sender, e.KeyChar, AnchorGridDb) Then
             e.Handled = True
             RethinkBarLayout()
+            pnlPreview.Refresh()
         End If
     End Sub
     Private Sub tbAnchorGrid_Leave(sender As Object, e As EventArgs) Handles tbAnchorGrid.Leave

@@ -81,4 +81,23 @@ Module FormDriver
         CType(Member(Form, "btnExport"), Button).PerformClick()
         Return Clipboard.GetText()
     End Function
+
+    ''' <summary>The lines of words in an export, between its first line and "};".</summary>
+    Function WordLines(Text As String) As String()
+        Dim Lines = Text.Split({vbCrLf}, StringSplitOptions.None)
+        Return Lines.Skip(1).Take(Lines.Length - 3).ToArray()
+    End Function
+
+    ''' <summary>Colours the bottom square blue and the top square red.</summary>
+    Sub ColourBothEnds(Form As frmFrontend)
+        ClickAnchor(Form, 0, Color.Blue)
+        ClickAnchor(Form, Anchors(Form).Count - 1, Color.Red)
+    End Sub
+
+    ''' <summary>Ticks or unticks "Skala einblenden" as a click on it does.</summary>
+    Sub SwitchScale(Form As frmFrontend, Checked As Boolean)
+        Dim Box As CheckBox = Member(Form, "cbShowScale")
+        Box.Checked = Checked
+        Run(Form, "cbShowScale_Click", Box, EventArgs.Empty)
+    End Sub
 End Module
