@@ -189,14 +189,13 @@ Public Class frmFrontend
 
     ''' <summary>
     ''' True when an integer multiple of Grid lies in [P1, P2), where P1 is the previous row's dB
-    ''' and P2 is the current row's dB. Grid must be non-zero.
+    ''' and P2 is the current row's dB. A Grid of 0 finds none.
     ''' </summary>
     Private Function GridPos(Grid As Integer, P1 As Double, P2 As Double, ByRef Pos As Integer) As Boolean
         Dim VPos As Integer
-        ' Implicit conversion rounds to the nearest integer. The test below accepts the value only
-        ' if it did not fall below P1.
-        VPos = P1
-        If P2 > VPos AndAlso P1 <= VPos Then
+        ' The smallest integer not below P1. The test below accepts it only if it lies below P2.
+        VPos = Math.Ceiling(P1)
+        If Grid <> 0 AndAlso P2 > VPos AndAlso P1 <= VPos Then
             ' Integer division equals real division only for exact multiples.
             If VPos \ Grid = VPos / Grid Then
                 ' Moves the mark to the previous row when that row is closer. Example: step 0.2043
@@ -243,7 +242,7 @@ Public Class frmFrontend
         For y As Integer = 1 To BarHeight - 2
             P1 = y * Step_no + BottomDb
             PVPos = y
-            If GridPos(AnchorGridDb, dBV, P1, PVPos) Then
+            If GridPos(AnchorGridDb, dBV, P1, PVPos) AndAlso PVPos > 0 Then
                 NewAnchor = Nothing
                 NewAnchor.Position = PVPos
                 NewAnchor.dBV = CInt(P1).ToString()
@@ -732,6 +731,7 @@ Public Class frmFrontend
     Private Sub tbScaleAlpha_KeyPress(sender As Object, e As KeyPressEventArgs) Handles tbScaleAlpha.KeyPress
         If IntResultOnEnterKey(sender, e.KeyChar, ScaleAlpha) Then
             e.Handled = True
+            ScaleAlpha = Math.Max(0, Math.Min(255, ScaleAlpha))
             RethinkScaleColor()
             pnlPreview.Refresh()
         End If

@@ -41,6 +41,11 @@ Public Class JobTests
                 Dim Anchor = All.Single(Function(A) CStr(Part(A, "dBV")) = dB.ToString())
                 Assert.InRange(CInt(Part(Anchor, "Position")), (dB + 30) * 235 / 40 - 1, (dB + 30) * 235 / 40 + 1)
             Next
+            Type(Form, "tbDbBottom", "-48")
+            Assert.Equal(6, Anchors(Form).Count)
+            Assert.Equal("-36", Part(Anchors(Form)(1), "dBV"))
+            Type(Form, "tbAnchorGrid", "0")
+            Assert.Equal(2, Anchors(Form).Count)
         End Using
     End Sub
 
@@ -98,6 +103,8 @@ Public Class JobTests
             ColourBothEnds(Form)
             SwitchScale(Form, True)
             Type(Form, "tbScaleGrid", "12")
+            Type(Form, "tbScaleAlpha", "300")
+            Assert.Equal(255, CInt(Member(Form, "ScaleAlpha")))
             Type(Form, "tbScaleAlpha", "255")
             AnswerColorDialog(Form, Color.Lime)
             Run(Form, "pbScaleColor_Click", Nothing, EventArgs.Empty)
@@ -108,6 +115,8 @@ Public Class JobTests
             For Each Row In Ticks
                 Assert.Equal(Enumerable.Repeat("0x07E0", 7), Words.Skip((235 - Row) * 7).Take(7))
             Next
+            Type(Form, "tbScaleGrid", "0")
+            Assert.Empty(Ticks)
             SwitchScale(Form, False)
             Assert.Empty(Ticks)
             Assert.DoesNotContain("0x07E0", Export(Form))
