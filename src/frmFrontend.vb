@@ -195,7 +195,7 @@ Public Class frmFrontend
         Dim VPos As Integer
         ' The smallest integer not below P1. The test below accepts it only if it lies below P2.
         VPos = Math.Ceiling(P1)
-        If Grid <> 0 AndAlso P2 > VPos AndAlso P1 <= VPos Then
+        If Grid <> 0 AndAlso P2 > VPos Then
             ' Integer division equals real division only for exact multiples.
             If VPos \ Grid = VPos / Grid Then
                 ' Moves the mark to the previous row when that row is closer. Example: step 0.2043
