@@ -218,15 +218,15 @@ Public Class frmFrontend
     ''' over from the old list by order, not by dB value.
     ''' </summary>
     Private Sub RethinkBarLayout()
-        Dim P1 As Double
+        Dim RowDb As Double
         Dim NewAnchor As AnchorPoint
-        Dim dBV As Double
-        Dim Step_no As Double
+        Dim PreviousRowDb As Double
+        Dim DbPerRow As Double
         Dim NewAnchors As New List(Of AnchorPoint)
-        Dim PVPos As Integer
+        Dim MarkRow As Integer
 
         ' Example: 2 to -46 dB over 236 rows gives 48 / 235 = 0.2043 dB per row.
-        Step_no = (TopDb - BottomDb) / (BarHeight - 1)
+        DbPerRow = (TopDb - BottomDb) / (BarHeight - 1)
         ' Either way the first anchor sits at row 0.
         If Anchors.Count >= 2 AndAlso Anchors(0).ColorSet Then
             NewAnchors.Add(Anchors(0))
@@ -237,15 +237,15 @@ Public Class frmFrontend
             NewAnchor.dBV = TopDb.ToString()
             NewAnchors.Add(Nothing)
         End If
-        dBV = BottomDb
+        PreviousRowDb = BottomDb
         ' Rows 0 and BarHeight - 1 are left out here because they hold the end anchors.
         For y As Integer = 1 To BarHeight - 2
-            P1 = y * Step_no + BottomDb
-            PVPos = y
-            If GridPos(AnchorGridDb, dBV, P1, PVPos) AndAlso PVPos > 0 Then
+            RowDb = y * DbPerRow + BottomDb
+            MarkRow = y
+            If GridPos(AnchorGridDb, PreviousRowDb, RowDb, MarkRow) AndAlso MarkRow > 0 Then
                 NewAnchor = Nothing
-                NewAnchor.Position = PVPos
-                NewAnchor.dBV = CInt(P1).ToString()
+                NewAnchor.Position = MarkRow
+                NewAnchor.dBV = CInt(RowDb).ToString()
                 ' The last old anchor is kept back, so its colour goes to the top end anchor.
                 If Anchors.Count > 1 Then
                     If Anchors(0).ColorSet Then
@@ -256,7 +256,7 @@ Public Class frmFrontend
                 End If
                 NewAnchors.Add(NewAnchor)
             End If
-            dBV = P1
+            PreviousRowDb = RowDb
         Next
         ' Grid anchors never reach the top row, so the top end anchor is always appended here.
         If NewAnchors(NewAnchors.Count - 1).Position <> BarHeight - 1 Then
@@ -385,21 +385,21 @@ Public Class frmFrontend
     ''' Uses the same row walk as RethinkBarLayout, but with ScaleGrid.
     ''' </summary>
     Private Sub RethinkScaleLayout()
-        Dim P1 As Double
-        Dim Step_no As Double
-        Dim dBV As Double
-        Dim PVPos As Integer
+        Dim RowDb As Double
+        Dim DbPerRow As Double
+        Dim PreviousRowDb As Double
+        Dim MarkRow As Integer
 
         Scales.Clear()
-        Step_no = (TopDb - BottomDb) / (BarHeight - 1)
-        dBV = BottomDb
+        DbPerRow = (TopDb - BottomDb) / (BarHeight - 1)
+        PreviousRowDb = BottomDb
         For y As Integer = 1 To BarHeight - 2
-            P1 = y * Step_no + BottomDb
-            PVPos = y
-            If GridPos(ScaleGrid, dBV, P1, PVPos) Then
-                Scales.Add(PVPos)
+            RowDb = y * DbPerRow + BottomDb
+            MarkRow = y
+            If GridPos(ScaleGrid, PreviousRowDb, RowDb, MarkRow) Then
+                Scales.Add(MarkRow)
             End If
-            dBV = P1
+            PreviousRowDb = RowDb
         Next
     End Sub
 
