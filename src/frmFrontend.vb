@@ -301,7 +301,7 @@ Public Class frmFrontend
         End If
     End Function
 
-    Private Function DblFromTbFeedBack(TB As TextBox, ByRef Value As Double) As Boolean
+    Private Function DblFromTbFeedback(TB As TextBox, ByRef Value As Double) As Boolean
         If DblFromTb(TB, Value) Then
             TB.BackColor = SystemColors.Window
             Return True
@@ -316,7 +316,7 @@ Public Class frmFrontend
     End Function
 
     Private Function DblResultOnEnterKey(TB As TextBox, Key As Char, ByRef Value As Double) As Boolean
-        Return Key = ControlChars.Cr AndAlso DblFromTbFeedBack(TB, Value)
+        Return Key = ControlChars.Cr AndAlso DblFromTbFeedback(TB, Value)
     End Function
 
     Private Sub ChangeColor(AnchorIndex As Integer, Optional Clear As Boolean = False)
