@@ -580,20 +580,20 @@ Public Class frmFrontend
                 End If
             End If
             If Scales.Count > 0 AndAlso Not Colors Is Nothing Then
-                Dim anker As Integer
+                Dim ScaleIndex As Integer
                 BaseLineX = Zoom * BarWidth
                 If Zoom = 1 Then
-                    For anker = 0 To Scales.Count - 1
-                        Pen = New Pen(ShadedColor(Colors(Scales(anker)), ScaleColor))
-                        BaseLineY = Zoom * BarHeight - 1 - Zoom * Scales(anker)
+                    For ScaleIndex = 0 To Scales.Count - 1
+                        Pen = New Pen(ShadedColor(Colors(Scales(ScaleIndex)), ScaleColor))
+                        BaseLineY = Zoom * BarHeight - 1 - Zoom * Scales(ScaleIndex)
                         e.Graphics.DrawLine(Pen, 0, BaseLineY, BaseLineX, BaseLineY)
                         Pen.Dispose()
                     Next
                 Else
-                    For anker = 0 To Scales.Count - 1
-                        TextBrush = New SolidBrush(ShadedColor(Colors(Scales(anker)), ScaleColor))
+                    For ScaleIndex = 0 To Scales.Count - 1
+                        TextBrush = New SolidBrush(ShadedColor(Colors(Scales(ScaleIndex)), ScaleColor))
                         ' Centres the zoomed tick band on the row.
-                        BaseLineY = Zoom * BarHeight - 1 - Zoom * Scales(anker) - Zoom \ 2
+                        BaseLineY = Zoom * BarHeight - 1 - Zoom * Scales(ScaleIndex) - Zoom \ 2
                         e.Graphics.FillRectangle(TextBrush, 0, BaseLineY, BaseLineX, Zoom)
                         TextBrush.Dispose()
                     Next
