@@ -645,22 +645,22 @@ Public Class frmFrontend
 #End Region
 
     Private Sub btnExport_Click(sender As Object, e As EventArgs) Handles btnExport.Click
-        Dim QuadCount, Rest As Integer
+        Dim LineCount, Rest As Integer
         Dim ResultSB As System.Text.StringBuilder
         ' Writes 16 words per line. Example: 7*236 = 1652 gives 103 full lines plus 4 words. For
         ' an exact multiple, one line is held back, so the last line is always written below
         ' without a trailing comma.
-        QuadCount = BarWidth * BarHeight \ 16
+        LineCount = BarWidth * BarHeight \ 16
         ' About 8 characters per word ("0x1234, "), plus room for the header and footer.
         ResultSB = New System.Text.StringBuilder(BarWidth * BarHeight * 8 + 200)
-        If QuadCount * 16 = BarWidth * BarHeight Then
-            QuadCount -= 1
+        If LineCount * 16 = BarWidth * BarHeight Then
+            LineCount -= 1
         End If
         ' The C side must define these names so that their product equals BarWidth * BarHeight.
         ResultSB.Append("static const uint16_t barcolors[ITEM_WIDTH * BAR_HEIGHT] = {" & vbCrLf)
         Dim ColorPos As Integer = 0
         Dim X, Y As Integer
-        For QuadIndexM16 As Integer = 0 To QuadCount - 1
+        For LineIndex As Integer = 0 To LineCount - 1
             ResultSB.Append(vbTab)
             For i As Integer = 0 To 14
                 ResultSB.Append(ColorWord(X, Y))
