@@ -560,20 +560,20 @@ Public Class frmFrontend
             ' The bar lies left of BaseLineX and the markers lie right of it, so they never
             ' overlap.
             If Not Colors Is Nothing Then
-                Dim X, Y As Integer
+                Dim ColorIndex, Y As Integer
                 BaseLineX = Zoom * BarWidth
                 If Zoom = 1 Then
                     For Y = 0 To BarHeight - 1
-                        X = BarHeight - Y - 1
-                        Pen = New Pen(Colors(X))
+                        ColorIndex = BarHeight - Y - 1
+                        Pen = New Pen(Colors(ColorIndex))
                         e.Graphics.DrawLine(Pen, 0, Y, BaseLineX, Y)
                         Pen.Dispose()
                     Next
                 Else
                     For Y = 0 To BarHeight - 1
-                        X = BarHeight - Y - 1
+                        ColorIndex = BarHeight - Y - 1
                         BaseLineY = Zoom * Y
-                        TextBrush = New SolidBrush(Colors(X))
+                        TextBrush = New SolidBrush(Colors(ColorIndex))
                         e.Graphics.FillRectangle(TextBrush, 0, BaseLineY, BaseLineX, Zoom)
                         TextBrush.Dispose()
                     Next
